@@ -12,6 +12,13 @@ Partial Public Class Form2
     'curveTop and curveLeft are related to the scale of the picturebox, used for resizing.
     Private curveTop, curveLeft, bottomSpace, rightSpace As Integer
 
+    'Tops of the y axes of the fit and PDF plots, set from Form1's maxima before each drawing.
+    Private maxYitemFit, maxYscoreFit As Integer
+    Private maxYPDF As Single
+
+    'The font family of the legend text.
+    Private fontFamily As New FontFamily("Arial")
+
     'currentItem is the item which is being accessed
     Private currentItem As Integer
 

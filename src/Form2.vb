@@ -25,6 +25,15 @@ Partial Public Class Form2
     Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
     Friend WithEvents Button7 As System.Windows.Forms.Button
 
+    Public Sub New()
+        InitializeComponent()
+        ' The y axis is drawn at x = 40. Below the x axis sit ticks and labels down to 23 px plus
+        ' a line of text, and the last theta label needs room at the right edge.
+        curveLeft = 40
+        bottomSpace = 40
+        rightSpace = 20
+    End Sub
+
     ''' <summary>
     ''' Maximising and restoring raise SizeChanged but not ResizeEnd, so the plot is redrawn here as
     ''' well.
