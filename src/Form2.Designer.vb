@@ -85,7 +85,7 @@ Partial Class Form2
         Me.GroupBox1.Controls.Add(Me.ComboBox4)
         Me.GroupBox1.Location = New System.Drawing.Point(100, 470)
         Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.Size = New System.Drawing.Size(540, 92)
+        Me.GroupBox1.Size = New System.Drawing.Size(540, 88)
         Me.GroupBox1.TabIndex = 1
         Me.GroupBox1.TabStop = False
         '
@@ -131,7 +131,7 @@ Partial Class Form2
         '
         'Label1
         '
-        Me.Label1.Location = New System.Drawing.Point(8, 64)
+        Me.Label1.Location = New System.Drawing.Point(8, 62)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(34, 20)
         Me.Label1.TabIndex = 5
@@ -139,14 +139,14 @@ Partial Class Form2
         '
         'NumericUpDown1
         '
-        Me.NumericUpDown1.Location = New System.Drawing.Point(44, 62)
+        Me.NumericUpDown1.Location = New System.Drawing.Point(44, 60)
         Me.NumericUpDown1.Name = "NumericUpDown1"
         Me.NumericUpDown1.Size = New System.Drawing.Size(54, 20)
         Me.NumericUpDown1.TabIndex = 6
         '
         'Label2
         '
-        Me.Label2.Location = New System.Drawing.Point(106, 64)
+        Me.Label2.Location = New System.Drawing.Point(106, 62)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(56, 20)
         Me.Label2.TabIndex = 7
@@ -154,14 +154,14 @@ Partial Class Form2
         '
         'NumericUpDown2
         '
-        Me.NumericUpDown2.Location = New System.Drawing.Point(164, 62)
+        Me.NumericUpDown2.Location = New System.Drawing.Point(164, 60)
         Me.NumericUpDown2.Name = "NumericUpDown2"
         Me.NumericUpDown2.Size = New System.Drawing.Size(46, 20)
         Me.NumericUpDown2.TabIndex = 8
         '
         'CheckBox1
         '
-        Me.CheckBox1.Location = New System.Drawing.Point(222, 62)
+        Me.CheckBox1.Location = New System.Drawing.Point(222, 60)
         Me.CheckBox1.Name = "CheckBox1"
         Me.CheckBox1.Size = New System.Drawing.Size(90, 22)
         Me.CheckBox1.TabIndex = 9
@@ -169,7 +169,7 @@ Partial Class Form2
         '
         'CheckBox2
         '
-        Me.CheckBox2.Location = New System.Drawing.Point(314, 62)
+        Me.CheckBox2.Location = New System.Drawing.Point(314, 60)
         Me.CheckBox2.Name = "CheckBox2"
         Me.CheckBox2.Size = New System.Drawing.Size(80, 22)
         Me.CheckBox2.TabIndex = 10
@@ -205,7 +205,7 @@ Partial Class Form2
         'ComboBox4
         '
         Me.ComboBox4.Items.AddRange(New Object() {"Both", "Observed", "Simulated"})
-        Me.ComboBox4.Location = New System.Drawing.Point(410, 62)
+        Me.ComboBox4.Location = New System.Drawing.Point(410, 60)
         Me.ComboBox4.Name = "ComboBox4"
         Me.ComboBox4.Size = New System.Drawing.Size(120, 21)
         Me.ComboBox4.TabIndex = 14
@@ -269,8 +269,7 @@ Partial Class Form2
         '
         'Form2
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(884, 571)
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.GroupBox1)
