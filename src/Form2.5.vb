@@ -41,6 +41,25 @@ Partial Public Class Form2
         Process.Start("notepad.exe", myIrtFS)
     End Sub
 
+    ''' <summary>
+    ''' Saves the current view of every item as Item<number>.gif in the folder the user picks, drawn
+    ''' off-screen by Plot at the picture box's size, then shows the item shown before.
+    ''' </summary>
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        If FolderBrowserDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return
+        Dim shownItem As Decimal = NumericUpDown1.Value
+        For item As Integer = 1 To Form1.numItems
+            NumericUpDown1.Value = item
+            Dim bm As New Bitmap(PictureBox1.Width, PictureBox1.Height)
+            Using g As Graphics = Graphics.FromImage(bm)
+                g.FillRectangle(Brushes.White, 0, 0, bm.Width, bm.Height)
+                Plot(PictureBox1, New PaintEventArgs(g, New Rectangle(0, 0, bm.Width, bm.Height)))
+            End Using
+            bm.Save(IO.Path.Combine(FolderBrowserDialog1.SelectedPath, "Item" & item & ".gif"), System.Drawing.Imaging.ImageFormat.Gif)
+        Next
+        NumericUpDown1.Value = shownItem
+    End Sub
+
     Private Sub CheckBox2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
         If CheckBox2.Checked Then
             NumericUpDown2.Enabled = False

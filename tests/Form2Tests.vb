@@ -38,4 +38,41 @@ Public Class Form2Tests
         Assert.True(p.Skip(1).All(Function(x) x > 0.05), "the fitting items")
     End Sub
 
+    'Answers the next dialog that opens with result.
+    Private Shared Sub Answer(ByVal result As DialogResult)
+        Dim timer As New Timer() With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                       timer.Stop()
+                                       dialog.DialogResult = result
+                                   Next
+                               End Sub
+        timer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub SaveAllWritesEachItemsPlotUnlessCancelled()
+        Dim plots As Form2 = PlotsOfMisfittingItem()
+        plots.NumericUpDown1.Value = 3
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(folder)
+        plots.FolderBrowserDialog1.SelectedPath = folder
+
+        Answer(DialogResult.Cancel)
+        plots.Button3.PerformClick()
+        Assert.Empty(IO.Directory.GetFiles(folder))
+
+        Answer(DialogResult.OK)
+        plots.Button3.PerformClick()
+        Dim shown As Decimal = plots.NumericUpDown1.Value
+        plots.Close()
+        Assert.Equal(3D, shown)
+        Dim gifs = Enumerable.Range(1, 4).Select(Function(i) IO.File.ReadAllBytes(IO.Path.Combine(folder, "Item" & i & ".gif"))).ToList()
+        Assert.Equal(4, gifs.Select(Function(g) Convert.ToBase64String(g)).Distinct().Count())
+        Using bm As New Bitmap(IO.Path.Combine(folder, "Item1.gif"))
+            Assert.Equal(plots.PictureBox1.Size, bm.Size)
+            Assert.True(bm.GetPixel(bm.Width - 2, bm.Height - 2).GetBrightness() > 0.9, "a white background")
+        End Using
+    End Sub
+
 End Class
