@@ -68,6 +68,7 @@ Public Class Form1
             thetas.Add(Single.Parse(f(0), Globalization.NumberStyles.Float, inv))
             responses.Add(y)
         Next
+        If thetas.Count = 0 Then Return "No examinees in " & responseFile
 
         ReadParameters(items)
         scalingD = D
@@ -84,7 +85,7 @@ Public Class Form1
     End Function
 
     'The blank-separated fields of a line; none for a blank line.
-    Public Shared Function Fields(ByVal line As String) As String()
+    Private Shared Function Fields(ByVal line As String) As String()
         Return line.Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
@@ -95,7 +96,7 @@ Public Class Form1
 
     'Whether the fields of an item line are MODEL CATEGORIES PARAMETERS, with as many parameters
     'as the model takes.
-    Public Shared Function ParametersFit(ByVal f() As String) As Boolean
+    Private Shared Function ParametersFit(ByVal f() As String) As Boolean
         Dim k As Integer
         If f.Length < 3 OrElse Not Integer.TryParse(f(1), k) OrElse k < 2 Then Return False
         For i As Integer = 2 To f.Length - 1
@@ -110,7 +111,7 @@ Public Class Form1
     End Function
 
     'Fills the item members from item lines that ParametersFit accepts.
-    Public Shared Sub ReadParameters(ByVal items As List(Of String()))
+    Private Shared Sub ReadParameters(ByVal items As List(Of String()))
         numItems = items.Count
         ReDim model(numItems), cate(numItems), a(numItems), b(numItems), c(numItems)
         Dim maxCate As Integer = 0
@@ -147,7 +148,7 @@ Public Class Form1
 
     'The model probabilities of the categories 0 to cate-1 of item j at theta, as Form2's plot
     'functions draw them.
-    Public Shared Function Probabilities(ByVal j As Integer, ByVal theta As Double) As Double()
+    Private Shared Function Probabilities(ByVal j As Integer, ByVal theta As Double) As Double()
         Dim k As Integer = cate(j)
         Dim p(k - 1) As Double
         Select Case model(j)
@@ -180,13 +181,13 @@ Public Class Form1
 
     'The ability interval of theta: numIntervals equal widths over -3 to 3, the ends taking the
     'thetas beyond them.
-    Public Shared Function IntervalOf(ByVal theta As Single) As Integer
+    Private Shared Function IntervalOf(ByVal theta As Single) As Integer
         Dim i As Integer = CInt(Math.Floor((theta + 3) * numIntervals / 6))
         Return Math.Min(Math.Max(i, 0), numIntervals - 1)
     End Function
 
     'A category drawn from the model at theta with the uniform number u.
-    Public Shared Function Draw(ByVal j As Integer, ByVal theta As Double, ByVal u As Double) As Integer
+    Private Shared Function Draw(ByVal j As Integer, ByVal theta As Double, ByVal u As Double) As Integer
         Dim p() As Double = Probabilities(j, theta)
         For cat As Integer = 0 To p.Length - 2
             u -= p(cat)
@@ -206,7 +207,7 @@ Public Class Form1
     ''' of one replicate simulated from the model, their distributions, the fit statistics and the
     ''' score distributions.
     ''' </summary>
-    Public Shared Sub Compute(ByVal theta() As Single, ByVal y()() As Integer)
+    Private Shared Sub Compute(ByVal theta() As Single, ByVal y()() As Integer)
         Dim maxCate As Integer = cate.Max()
         ReDim numExaminees(numItems)
         ReDim cb(1, numItems, maxCate, 3, numIntervals - 1), sr(1, numItems, maxCate, numIntervals - 1)

@@ -32,7 +32,7 @@ Public Class Form2Tests
         plots.Close()
 
         Dim lines() As String = IO.File.ReadAllLines(Form1.path + "\" + Form1.filenameWithoutExtension + "_RP_p_rise.out")
-        Dim p() As Double = lines.Skip(1).Select(Function(l) Double.Parse(Form1.Fields(l)(3), Globalization.CultureInfo.InvariantCulture)).ToArray()
+        Dim p() As Double = lines.Skip(1).Select(Function(l) Double.Parse(l.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)(3), Globalization.CultureInfo.InvariantCulture)).ToArray()
         Assert.Equal(4, p.Length)
         Assert.True(p(0) < 0.05, "the misfitting item")
         Assert.True(p.Skip(1).All(Function(x) x > 0.05), "the fitting items")
