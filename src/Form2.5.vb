@@ -42,8 +42,8 @@ Partial Public Class Form2
     End Sub
 
     ''' <summary>
-    ''' Saves the current view of every item as Item<number>.gif in the folder the user picks, drawn
-    ''' off-screen by Plot at the picture box's size, then shows the item shown before.
+    ''' Saves the current view of every item as Item1.gif, Item2.gif ... in the folder the user
+    ''' picks, drawn off-screen by Plot at the picture box's size, then shows the item shown before.
     ''' </summary>
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         If FolderBrowserDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return
