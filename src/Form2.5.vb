@@ -76,7 +76,7 @@ Partial Public Class Form2
         Dim CodeFS As String = Form1.programLocation + "\rplots\rise"
         Dim myProcess As New Process()
         myProcess.StartInfo.FileName = CodeFS
-        myProcess.StartInfo.Arguments = Form1.path + "\" + Form1.filenameWithoutExtension + "_RP.inp"
+        myProcess.StartInfo.Arguments = """" + Form1.path + "\" + Form1.filenameWithoutExtension + "_RP.inp"""
         myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
         myProcess.EnableRaisingEvents = True
 
@@ -86,6 +86,7 @@ Partial Public Class Form2
         ' The timeout is in milliseconds, about 11.6 days, and blocks this handler until the
         ' program exits.
         myProcess.WaitForExit(999999999)
+        myProcess.Dispose()
 
         Dim myRateFS As String = Form1.path + "\" + Form1.filenameWithoutExtension + "_RP_p_rise.out"
         Process.Start("notepad.exe", myRateFS)

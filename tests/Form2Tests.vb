@@ -1,9 +1,10 @@
 Public Class Form2Tests
 
     'Runs Form1 on four 3PLM items with responses drawn at the parameters in the file, except
-    'item 1, drawn with b = 1 where the file says -1, and returns the plot window, shown.
+    'item 1, drawn with b = 1 where the file says -1, and returns the plot window, shown. The
+    'files lie in a folder whose name has a space.
     Private Shared Function PlotsOfMisfittingItem() As Form2
-        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & " run")
         IO.Directory.CreateDirectory(folder)
         Dim b() As Double = {-1, -0.5, 0, 0.5}
         IO.File.WriteAllLines(IO.Path.Combine(folder, "items.txt"), b.Select(Function(x) "3PLM 2 1.2 " & x.ToString(Globalization.CultureInfo.InvariantCulture) & " 0.2"))

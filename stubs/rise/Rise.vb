@@ -17,7 +17,7 @@ Module Rise
     Private intervals As Integer
 
     Function Main(ByVal args() As String) As Integer
-        Dim inp As String = String.Join(" ", args)
+        Dim inp As String = args(0)
         Dim settings() As String = IO.File.ReadAllLines(inp)
         intervals = CInt(settings(2))
         D = Double.Parse(settings(3), inv)
