@@ -206,10 +206,10 @@ Partial Public Class Form2
             For i As Integer = Form1.lowInterval - 1 To Form1.highInterval - 1
                 ' The skip test reads cb at category 0 for 3PLM and at currentCate otherwise,
                 ' matching the raw residual plot.
-                If Form1.model(currentItem) <> "3PLM" And Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then Continue For
-                If Form1.model(currentItem) = "3PLM" And Form1.cb(1, currentItem, 0, 1, i) = 0 And Form1.cb(1, currentItem, 0, 2, i) = 0 And Form1.cb(1, currentItem, 0, 3, i) = 0 Then Continue For
+                If Form1.model(currentItem).ToUpper <> "3PLM" And Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then Continue For
+                If Form1.model(currentItem).ToUpper = "3PLM" And Form1.cb(1, currentItem, 0, 1, i) = 0 And Form1.cb(1, currentItem, 0, 2, i) = 0 And Form1.cb(1, currentItem, 0, 3, i) = 0 Then Continue For
 
-                If Form1.model(currentItem) = "3PLM" Then
+                If Form1.model(currentItem).ToUpper = "3PLM" Then
                     ' For 3PLM the sr slot is currentCate - 1, not the 0 used for cb. For example,
                     ' currentCate 1 reads sr slot 0.
                     curveX = CType(sr2Curve(Form1.sr(1, currentItem, currentCate - 1, i)), Single)

@@ -413,7 +413,7 @@ Partial Public Class Form2
         ' NumericUpDown1.Value is used directly as an index into Form1's per-item arrays, so its
         ' range must stay within them.
         currentItem = NumericUpDown1.Value
-        If Form1.model(currentItem) = "3PLM" Then
+        If Form1.model(currentItem).ToUpper = "3PLM" Then
             Label2.Enabled = False
             NumericUpDown2.Enabled = False
             ' A 3PLM item has a single curve, so the category range is pinned to 1. plot3PLM does
@@ -461,7 +461,7 @@ Partial Public Class Form2
         ' The item and category limits are re-read here because the numeric controls may have
         ' changed while another view was active.
         currentItem = NumericUpDown1.Value
-        If Form1.model(currentItem) <> "3PLM" Then
+        If Form1.model(currentItem).ToUpper <> "3PLM" Then
             Label2.Enabled = True
             NumericUpDown2.Enabled = True
             NumericUpDown2.Maximum = Form1.cate(currentItem) - 1
@@ -500,7 +500,7 @@ Partial Public Class Form2
 
         currentItem = NumericUpDown1.Value
 
-        If Form1.model(currentItem) <> "3PLM" Then
+        If Form1.model(currentItem).ToUpper <> "3PLM" Then
             Label2.Enabled = True
             NumericUpDown2.Enabled = True
             NumericUpDown2.Maximum = Form1.cate(currentItem) - 1

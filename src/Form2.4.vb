@@ -114,7 +114,7 @@ Partial Public Class Form2
 
                     ' Intervals where all three cb values are zero are skipped, so no point or bar
                     ' is drawn for them. 3PLM always reads category 0.
-                    If Form1.model(currentItem) = "3PLM" And Form1.cb(1, currentItem, 0, 1, i) = 0 And Form1.cb(1, currentItem, 0, 2, i) = 0 And Form1.cb(1, currentItem, 0, 3, i) = 0 Then 'space for correct item only
+                    If Form1.model(currentItem).ToUpper = "3PLM" And Form1.cb(1, currentItem, 0, 1, i) = 0 And Form1.cb(1, currentItem, 0, 2, i) = 0 And Form1.cb(1, currentItem, 0, 3, i) = 0 Then 'space for correct item only
                         Continue For
                     End If
 
@@ -154,7 +154,7 @@ Partial Public Class Form2
                 For i As Integer = Form1.lowInterval - 1 To Form1.highInterval - 1
 
                     ' Same skip rule as the 3PLM branch, but using the selected category.
-                    If Form1.model(currentItem) <> "3PLM" And Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then 'space for first and last category
+                    If Form1.model(currentItem).ToUpper <> "3PLM" And Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then 'space for first and last category
                         Continue For
                     End If
 
@@ -231,18 +231,18 @@ Partial Public Class Form2
             For i As Integer = Form1.lowInterval - 1 To Form1.highInterval - 1
 
 
-                If Form1.model(currentItem) <> "3PLM" And Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then 'space for first and last category
+                If Form1.model(currentItem).ToUpper <> "3PLM" And Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then 'space for first and last category
                     Continue For  ' ignore  the points if prob is equal to zero.
                 End If
 
-                If Form1.model(currentItem) = "3PLM" And Form1.cb(1, currentItem, 0, 1, i) = 0 And Form1.cb(1, currentItem, 0, 2, i) = 0 And Form1.cb(1, currentItem, 0, 3, i) = 0 Then 'space for correct item
+                If Form1.model(currentItem).ToUpper = "3PLM" And Form1.cb(1, currentItem, 0, 1, i) = 0 And Form1.cb(1, currentItem, 0, 2, i) = 0 And Form1.cb(1, currentItem, 0, 3, i) = 0 Then 'space for correct item
                     Continue For  ' ignore  the points if prob is equal to zero.
                 End If
 
                 Dim sr2y As Single
                 Dim thetaX As Single
 
-                If Form1.model(currentItem) = "3PLM" Then
+                If Form1.model(currentItem).ToUpper = "3PLM" Then
                     ' For 3PLM the sr category index is currentCate - 1. Other models index sr
                     ' with currentCate directly.
                     sr2y = sr2Curve(Form1.sr(1, currentItem, currentCate - 1, i))
