@@ -304,6 +304,7 @@ Partial Public Class Form2
                     e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
                     text = "Simulated"
                     e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                    tempFont.Dispose()
                 End If
 
                 ' The baseline is redrawn after the curves so it sits on top of them.
@@ -385,6 +386,7 @@ Partial Public Class Form2
                     e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
                     text = "Simulated"
                     e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                    tempFont.Dispose()
                 End If
 
 
@@ -476,6 +478,7 @@ Partial Public Class Form2
                     e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
                     text = "Expected"
                     e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                    tempFont.Dispose()
                 End If
 
             End If
@@ -553,6 +556,7 @@ Partial Public Class Form2
                     e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
                     text = "Expected"
                     e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                    tempFont.Dispose()
                 End If
 
                 ' The y-axis is redrawn over the lines that start at score 0.
@@ -642,6 +646,7 @@ Partial Public Class Form2
                 e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
                 text = "Simulated"
                 e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                tempFont.Dispose()
             End If
 
             e.Graphics.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400))
@@ -725,6 +730,7 @@ Partial Public Class Form2
                 e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
                 text = "Simulated"
                 e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                tempFont.Dispose()
             End If
 
             ' The y-axis is redrawn over the series that start at interval 1.
@@ -848,6 +854,9 @@ Partial Public Class Form2
                 e.Graphics.DrawString("Score Distribution", drawFont2, Brushes.Black, resizeW(280) - 60, 1)
             End If
 
+            drawFont.Dispose()
+            drawFont2.Dispose()
+            fontFamily2.Dispose()
         End If
 
         'put words on Y-axis
@@ -879,6 +888,10 @@ Partial Public Class Form2
             g.DrawString(text, Font, Brushes.Black, rectangle)
 
         End If
+
+        For i As Integer = 1 To 4
+            curve(i).Dispose()
+        Next
 
     End Sub
 

@@ -17,7 +17,7 @@ Partial Public Class Form2
         g = Graphics.FromImage(bm)
         ' A new Bitmap starts fully transparent. The white fill gives the saved GIF a solid
         ' background.
-        g.FillRectangle(New SolidBrush(Drawing.Color.White), 0, 0, PictureBox1.Width, PictureBox1.Height)
+        g.FillRectangle(Brushes.White, 0, 0, PictureBox1.Width, PictureBox1.Height)
 
         '*************************************************************************************************************
         maxYitemFit = CInt((Form1.maxItemFit / 10) + Form1.maxItemFit)
@@ -351,6 +351,7 @@ Partial Public Class Form2
                     g.DrawString(abstr1, boxfont, Brushes.Blue, boxleft + 3, boxtop + 7)
                     abstr1 = "Simulated"
                     g.DrawString(abstr1, boxfont, Brushes.Red, boxleft + 3, boxtop + 27)
+                    boxfont.Dispose()
                 End If
                 ' The baseline is drawn again after the curves and legend so it stays visible over
                 ' them.
@@ -441,6 +442,7 @@ Partial Public Class Form2
                     g.DrawString(abstr1, boxfont, Brushes.Blue, boxleft + 3, boxtop + 7)
                     abstr1 = "Simulated"
                     g.DrawString(abstr1, boxfont, Brushes.Red, boxleft + 3, boxtop + 27)
+                    boxfont.Dispose()
                 End If
 
                 g.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))  'main horizontal line
@@ -534,6 +536,7 @@ Partial Public Class Form2
                     g.DrawString(abstr1, boxfont, Brushes.Blue, boxleft + 3, boxtop + 7)
                     abstr1 = "Expected"
                     g.DrawString(abstr1, boxfont, Brushes.Red, boxleft + 3, boxtop + 27)
+                    boxfont.Dispose()
                 End If
 
             End If
@@ -614,6 +617,7 @@ Partial Public Class Form2
                     g.DrawString(abstr1, boxfont, Brushes.Blue, boxleft + 3, boxtop + 7)
                     abstr1 = "Expected"
                     g.DrawString(abstr1, boxfont, Brushes.Red, boxleft + 3, boxtop + 27)
+                    boxfont.Dispose()
                 End If
 
                 g.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400)) 'left vertical line
@@ -709,6 +713,7 @@ Partial Public Class Form2
                 g.DrawString(abstr1, boxfont, Brushes.Blue, boxleft + 3, boxtop + 7)
                 abstr1 = "Simulated"
                 g.DrawString(abstr1, boxfont, Brushes.Red, boxleft + 3, boxtop + 27)
+                boxfont.Dispose()
             End If
             g.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400)) 'left vertical line
             '***********************************************   end of item fit plot *********************************************************************************
@@ -798,6 +803,7 @@ Partial Public Class Form2
                 g.DrawString(abstr1, boxfont, Brushes.Blue, boxleft + 3, boxtop + 7)
                 abstr1 = "Simulated"
                 g.DrawString(abstr1, boxfont, Brushes.Red, boxleft + 3, boxtop + 27)
+                boxfont.Dispose()
             End If
 
             g.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400)) 'left vertical line
@@ -908,6 +914,9 @@ Partial Public Class Form2
             If Me.RadioButton5.Checked = True Then
                 g.DrawString("Score Distribution", fontTitle, Brushes.Black, resizeW(280) - 60, 1)
             End If
+            fontHeader.Dispose()
+            fontTitle.Dispose()
+            font1.Dispose()
         End If
 
         'rotate y axis label
@@ -944,6 +953,11 @@ Partial Public Class Form2
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso SaveFileDialog1.FileName.Length > 0 Then
             bm.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Gif)
         End If
+        For i As Integer = 1 To 4
+            linePens(i).Dispose()
+        Next
+        g.Dispose()
+        bm.Dispose()
 
     End Sub
 End Class
