@@ -154,7 +154,7 @@ Partial Public Class Form2
                 For i As Integer = Form1.lowInterval - 1 To Form1.highInterval - 1
 
                     ' Same skip rule as the 3PLM branch, but using the selected category.
-                    If Form1.model(currentItem).ToUpper <> "3PLM" And Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then 'space for first and last category
+                    If Form1.model(currentItem) <> "3PLM" And Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then 'space for first and last category
                         Continue For
                     End If
 
