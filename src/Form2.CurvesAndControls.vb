@@ -1,5 +1,4 @@
 Partial Public Class Form2
-    Inherits System.Windows.Forms.Form
 
     'This form allows the user to display targeted item, test, or task curve and 
     'item curves on the plots, and pcm curves for a dichotomous item.

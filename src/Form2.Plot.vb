@@ -1,5 +1,4 @@
 Partial Public Class Form2
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Repaints the whole chart on every Paint event. Each radio-button block below draws its own

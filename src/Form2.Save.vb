@@ -1,6 +1,5 @@
 Option Explicit On
 Partial Public Class Form2
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Draws the chart chosen by the radio buttons and combo boxes, adds titles, legend and rotated

@@ -1,5 +1,4 @@
 Partial Public Class Form2
-    Inherits System.Windows.Forms.Form
 
     Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
         ComboBox1.Enabled = False
