@@ -38,7 +38,7 @@ Partial Public Class Form2
     ''' Maximising and restoring raise SizeChanged but not ResizeEnd, so the plot is redrawn here as
     ''' well.
     ''' </summary>
-    Private Sub Form2_Maximized(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+    Private Sub Form2_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         PictureBox1.Invalidate()
     End Sub
 
@@ -76,7 +76,7 @@ Partial Public Class Form2
     ''' <summary>
     ''' This layout repeats Form2_Load line for line, so any change must be made in both places.
     ''' </summary>
-    Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub Form2_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         ' Re-read on every resize so a changed Form1.numItems is picked up. Maximum is set before
         ' Minimum. If numItems is below 1, setting Minimum to 1 raises Maximum to 1.
@@ -114,7 +114,7 @@ Partial Public Class Form2
     ''' <summary>
     ''' Redraws once, after the user finishes dragging the border.
     ''' </summary>
-    Private Sub Form1_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
+    Private Sub Form2_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
 
         PictureBox1.Invalidate()
 
