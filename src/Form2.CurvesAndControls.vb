@@ -302,11 +302,11 @@ Partial Public Class Form2
 
     'This function takes a score number and turns it into 
     'the scaled value for the x-coordinate of the location in the plot window.
-    Public Function score2Curve(ByVal item As Single) As Object
+    Public Function score2Curve(ByVal score As Single) As Object
 
         Dim x As Integer
 
-        x = 600 * item / Form1.maxScore
+        x = 600 * score / Form1.maxScore
         x = resizeW(x)
 
         Return x

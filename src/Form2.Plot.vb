@@ -51,13 +51,13 @@ Partial Public Class Form2
 
         ' Index 0 is not assigned. Pen 2 (red dashed) marks every simulated or expected series and
         ' its legend line. Pen 4 (blue dashed) marks the ±1 band.
-        Dim curve(0 To 4) As Pen
-        curve(1) = New Pen(Color.Black, 1)
-        curve(2) = New Pen(Brushes.Red, 1)
-        curve(2).DashStyle = Drawing2D.DashStyle.Dash
-        curve(3) = New Pen(Color.Blue, 1)
-        curve(4) = New Pen(Color.Blue, 1)
-        curve(4).DashStyle = Drawing2D.DashStyle.Dash
+        Dim linePens(0 To 4) As Pen
+        linePens(1) = New Pen(Color.Black, 1)
+        linePens(2) = New Pen(Brushes.Red, 1)
+        linePens(2).DashStyle = Drawing2D.DashStyle.Dash
+        linePens(3) = New Pen(Color.Blue, 1)
+        linePens(4) = New Pen(Color.Blue, 1)
+        linePens(4).DashStyle = Drawing2D.DashStyle.Dash
 
         'Draw Axis and Interval points
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
@@ -72,8 +72,8 @@ Partial Public Class Form2
             e.Graphics.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400))
             For i = 0 To 10
                 e.Graphics.DrawLine(Pens.Black, 35, resizeH(i * 40), 40, resizeH(i * 40))
-                Dim score As String = Format(1.1 - (i + 1) * 0.1, "0.0")
-                e.Graphics.DrawString(score, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
+                Dim prob As String = Format(1.1 - (i + 1) * 0.1, "0.0")
+                e.Graphics.DrawString(prob, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
             Next
 
             e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -178,12 +178,12 @@ Partial Public Class Form2
             ' red solid.
             e.Graphics.DrawLine(Pens.Black, curveLeft, sr2Curve(0), resizeW(600), sr2Curve(0))
 
-            e.Graphics.DrawLine(curve(4), curveLeft, sr2Curve(1), resizeW(600), sr2Curve(1))
-            e.Graphics.DrawLine(curve(4), curveLeft, sr2Curve(-1), resizeW(600), sr2Curve(-1))
+            e.Graphics.DrawLine(linePens(4), curveLeft, sr2Curve(1), resizeW(600), sr2Curve(1))
+            e.Graphics.DrawLine(linePens(4), curveLeft, sr2Curve(-1), resizeW(600), sr2Curve(-1))
             e.Graphics.DrawLine(Pens.Blue, curveLeft, sr2Curve(2), resizeW(600), sr2Curve(2))
             e.Graphics.DrawLine(Pens.Blue, curveLeft, sr2Curve(-2), resizeW(600), sr2Curve(-2))
-            e.Graphics.DrawLine(curve(2), curveLeft, sr2Curve(3), resizeW(600), sr2Curve(3))
-            e.Graphics.DrawLine(curve(2), curveLeft, sr2Curve(-3), resizeW(600), sr2Curve(-3))
+            e.Graphics.DrawLine(linePens(2), curveLeft, sr2Curve(3), resizeW(600), sr2Curve(3))
+            e.Graphics.DrawLine(linePens(2), curveLeft, sr2Curve(-3), resizeW(600), sr2Curve(-3))
             e.Graphics.DrawLine(Pens.Red, curveLeft, sr2Curve(4), resizeW(600), sr2Curve(4))
             e.Graphics.DrawLine(Pens.Red, curveLeft, sr2Curve(-4), resizeW(600), sr2Curve(-4))
 
@@ -201,7 +201,7 @@ Partial Public Class Form2
 
             e.Graphics.DrawString("Latent Trait (Theta)", Font, Brushes.Black, PictureBox1.Width / 2 - 35, resizeH(400) + 23)
 
-            Dim curveX, CurveXPos As Single
+            Dim curveY, CurveXPos As Single
             For i As Integer = Form1.lowInterval - 1 To Form1.highInterval - 1
                 ' The skip test reads cb at category 0 for 3PLM and at currentCate otherwise,
                 ' matching the raw residual plot.
@@ -211,14 +211,14 @@ Partial Public Class Form2
                 If Form1.model(currentItem).ToUpper = "3PLM" Then
                     ' For 3PLM the sr slot is currentCate - 1, not the 0 used for cb. For example,
                     ' currentCate 1 reads sr slot 0.
-                    curveX = CType(sr2Curve(Form1.sr(1, currentItem, currentCate - 1, i)), Single)
+                    curveY = CType(sr2Curve(Form1.sr(1, currentItem, currentCate - 1, i)), Single)
                     CurveXPos = CType(theta2Curve(Form1.sr(0, currentItem, currentCate - 1, i)), Single)
                 Else
-                    curveX = CType(sr2Curve(Form1.sr(1, currentItem, currentCate, i)), Single)
+                    curveY = CType(sr2Curve(Form1.sr(1, currentItem, currentCate, i)), Single)
                     CurveXPos = CType(theta2Curve(Form1.sr(0, currentItem, currentCate, i)), Single)
                 End If
 
-                e.Graphics.DrawEllipse(Pens.Red, CurveXPos - 3, curveX - 3, 6, 6)
+                e.Graphics.DrawEllipse(Pens.Red, CurveXPos - 3, curveY - 3, 6, 6)
             Next
 
         End If
@@ -238,8 +238,8 @@ Partial Public Class Form2
                 e.Graphics.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400))
                 For i = 0 To 10
                     e.Graphics.DrawLine(Pens.Black, 35, resizeH(i * 40), 40, resizeH(i * 40))
-                    Dim score As String = Format(1.1 - (i + 1) * 0.1, "0.0")
-                    e.Graphics.DrawString(score, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
+                    Dim prob As String = Format(1.1 - (i + 1) * 0.1, "0.0")
+                    e.Graphics.DrawString(prob, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
                 Next
 
                 e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -281,7 +281,7 @@ Partial Public Class Form2
                         curvePoint = New PointF(theta2Curve(Form1.distXaxisCDF(i + 1)), prob2Curve(Form1.dist(2, 2, distType, i + 1)))
                         point(i) = curvePoint
                     Next
-                    e.Graphics.DrawCurve(curve(2), point)
+                    e.Graphics.DrawCurve(linePens(2), point)
                 End If
 
                 ' The legend is drawn after the curves. Its white fill covers whatever lies under
@@ -293,7 +293,7 @@ Partial Public Class Form2
                     e.Graphics.FillRectangle(Brushes.White, X, Y, 50, 40)
                     e.Graphics.DrawRectangle(Pens.Gray, X, Y, 50, 40)
                     e.Graphics.DrawLine(Pens.Blue, X + 5, Y + 5, X + 45, Y + 5)
-                    e.Graphics.DrawLine(curve(2), X + 5, Y + 25, X + 45, Y + 25)
+                    e.Graphics.DrawLine(linePens(2), X + 5, Y + 25, X + 45, Y + 25)
 
                     Dim tempFont As Font
                     tempFont = New Font(fontFamily, 9, FontStyle.Regular, GraphicsUnit.Pixel)
@@ -318,8 +318,8 @@ Partial Public Class Form2
                 ' 0, 0.1, 0.2 and 0.3.
                 For i As Single = 0 To maxYPDF Step 0.1
                     e.Graphics.DrawLine(Pens.Black, 35, free2Curve(maxYPDF, i), 40, free2Curve(maxYPDF, i))
-                    Dim standR As String = Format(i, "0.00")
-                    e.Graphics.DrawString(standR, Font, Brushes.Black, CInt(11), free2Curve(maxYPDF, i) - 7)
+                    Dim freq As String = Format(i, "0.00")
+                    e.Graphics.DrawString(freq, Font, Brushes.Black, CInt(11), free2Curve(maxYPDF, i) - 7)
                 Next
 
                 e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -375,7 +375,7 @@ Partial Public Class Form2
                     e.Graphics.FillRectangle(Brushes.White, X, Y, 50, 40)
                     e.Graphics.DrawRectangle(Pens.Gray, X, Y, 50, 40)
                     e.Graphics.DrawLine(Pens.Blue, X + 5, Y + 5, X + 45, Y + 5)
-                    e.Graphics.DrawLine(curve(2), X + 5, Y + 25, X + 45, Y + 25)
+                    e.Graphics.DrawLine(linePens(2), X + 5, Y + 25, X + 45, Y + 25)
 
                     Dim tempFont As Font
                     tempFont = New Font(fontFamily, 9, FontStyle.Regular, GraphicsUnit.Pixel)
@@ -400,8 +400,8 @@ Partial Public Class Form2
                 e.Graphics.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400))
                 For i = 0 To 10
                     e.Graphics.DrawLine(Pens.Black, 35, resizeH(i * 40), 40, resizeH(i * 40))
-                    Dim score As String = Format(1.1 - (i + 1) * 0.1, "0.0")
-                    e.Graphics.DrawString(score, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
+                    Dim prob As String = Format(1.1 - (i + 1) * 0.1, "0.0")
+                    e.Graphics.DrawString(prob, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
                 Next
 
                 e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -456,7 +456,7 @@ Partial Public Class Form2
                         curvePoint = New PointF(score2Curve(Form1.distXaxis(i)), prob2Curve(Form1.abDist(2, 2, i)))
                         point(i) = curvePoint
                     Next
-                    e.Graphics.DrawCurve(curve(2), point)
+                    e.Graphics.DrawCurve(linePens(2), point)
                 End If
 
 
@@ -467,7 +467,7 @@ Partial Public Class Form2
                     e.Graphics.FillRectangle(Brushes.White, X, Y, 50, 40)
                     e.Graphics.DrawRectangle(Pens.Gray, X, Y, 50, 40)
                     e.Graphics.DrawLine(Pens.Blue, X + 5, Y + 5, X + 45, Y + 5)
-                    e.Graphics.DrawLine(curve(2), X + 5, Y + 25, X + 45, Y + 25)
+                    e.Graphics.DrawLine(linePens(2), X + 5, Y + 25, X + 45, Y + 25)
 
                     Dim tempFont As Font
                     tempFont = New Font(fontFamily, 9, FontStyle.Regular, GraphicsUnit.Pixel)
@@ -488,8 +488,8 @@ Partial Public Class Form2
                 ' maxYPDF. For example, maxAb 0.12 gives 13 ticks from 0.00 to 0.12.
                 For i As Single = 0 To Form1.maxAb Step 0.01
                     e.Graphics.DrawLine(Pens.Black, 35, free2Curve(Form1.maxAb, i), 40, free2Curve(Form1.maxAb, i))
-                    Dim standR As String = Format(i, "0.00")
-                    e.Graphics.DrawString(standR, Font, Brushes.Black, CInt(11), free2Curve(Form1.maxAb, i) - 7)
+                    Dim freq As String = Format(i, "0.00")
+                    e.Graphics.DrawString(freq, Font, Brushes.Black, CInt(11), free2Curve(Form1.maxAb, i) - 7)
                 Next
                 e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
 
@@ -535,7 +535,7 @@ Partial Public Class Form2
                         curvePoint = New PointF(score2Curve(Form1.distXaxis(i)), free2Curve(Form1.maxAb, Form1.abDist(2, 1, i)))
                         point(i) = curvePoint
                     Next
-                    e.Graphics.DrawLines(curve(2), point)
+                    e.Graphics.DrawLines(linePens(2), point)
                 End If
 
                 If ComboBox4.Text.ToLower = "both" Then
@@ -545,7 +545,7 @@ Partial Public Class Form2
                     e.Graphics.FillRectangle(Brushes.White, X, Y, 50, 40)
                     e.Graphics.DrawRectangle(Pens.Gray, X, Y, 50, 40)
                     e.Graphics.DrawLine(Pens.Blue, X + 5, Y + 5, X + 45, Y + 5)
-                    e.Graphics.DrawLine(curve(2), X + 5, Y + 25, X + 45, Y + 25)
+                    e.Graphics.DrawLine(linePens(2), X + 5, Y + 25, X + 45, Y + 25)
 
                     Dim tempFont As Font
                     tempFont = New Font(fontFamily, 9, FontStyle.Regular, GraphicsUnit.Pixel)
@@ -575,8 +575,8 @@ Partial Public Class Form2
             ' never ends.
             For i As Single = 0 To maxYitemFit Step OptInterval(maxYitemFit)
                 e.Graphics.DrawLine(Pens.Black, 35, free2Curve(maxYitemFit, i), 40, free2Curve(maxYitemFit, i))
-                Dim itemFitP As String = Format(i, "0")
-                e.Graphics.DrawString(itemFitP, Font, Brushes.Black, 11, free2Curve(maxYitemFit, i) - 7)
+                Dim chiValue As String = Format(i, "0")
+                e.Graphics.DrawString(chiValue, Font, Brushes.Black, 11, free2Curve(maxYitemFit, i) - 7)
             Next
 
             ' One tick per item, numbered from 1, with the same even/odd long/short pattern as the
@@ -594,11 +594,11 @@ Partial Public Class Form2
                     adjustX = 5
                 End If
                 If Int(i / 2) = i / 2 Then
-                    Dim score As String = Format(i, "0")
-                    e.Graphics.DrawString(score, Font, Brushes.Black, item2Curve(i) - adjustX, resizeH(400) + 10)
+                    Dim item As String = Format(i, "0")
+                    e.Graphics.DrawString(item, Font, Brushes.Black, item2Curve(i) - adjustX, resizeH(400) + 10)
                 Else
-                    Dim score As String = Format(i, "0")
-                    e.Graphics.DrawString(score, Font, Brushes.Black, item2Curve(i) - adjustX, resizeH(400) + 5)
+                    Dim item As String = Format(i, "0")
+                    e.Graphics.DrawString(item, Font, Brushes.Black, item2Curve(i) - adjustX, resizeH(400) + 5)
                 End If
             Next
             e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -624,7 +624,7 @@ Partial Public Class Form2
                     point(i) = curvePoint
                     e.Graphics.DrawString(i + 1, Font, Brushes.Red, curvePoint)
                 Next
-                e.Graphics.DrawLines(curve(2), point)
+                e.Graphics.DrawLines(linePens(2), point)
 
             End If
 
@@ -635,7 +635,7 @@ Partial Public Class Form2
                 e.Graphics.FillRectangle(Brushes.White, X, Y, 50, 40)
                 e.Graphics.DrawRectangle(Pens.Gray, X, Y, 50, 40)
                 e.Graphics.DrawLine(Pens.Blue, X + 5, Y + 5, X + 45, Y + 5)
-                e.Graphics.DrawLine(curve(2), X + 5, Y + 25, X + 45, Y + 25)
+                e.Graphics.DrawLine(linePens(2), X + 5, Y + 25, X + 45, Y + 25)
 
                 Dim tempFont As Font
                 tempFont = New Font(fontFamily, 9, FontStyle.Regular, GraphicsUnit.Pixel)
@@ -659,8 +659,8 @@ Partial Public Class Form2
             ' Same scaling rule as the item fit axis, using maxYscoreFit.
             For i As Single = 0 To maxYscoreFit Step OptInterval(maxYscoreFit)
                 e.Graphics.DrawLine(Pens.Black, 35, free2Curve(maxYscoreFit, i), 40, free2Curve(maxYscoreFit, i))
-                Dim itemFitP As String = Format(i, "0")
-                e.Graphics.DrawString(itemFitP, Font, Brushes.Black, 11, free2Curve(maxYscoreFit, i) - 7)
+                Dim chiValue As String = Format(i, "0")
+                e.Graphics.DrawString(chiValue, Font, Brushes.Black, 11, free2Curve(maxYscoreFit, i) - 7)
             Next
 
             ' One tick per score interval, numbered from 1.
@@ -677,11 +677,11 @@ Partial Public Class Form2
                     adjustX = 5
                 End If
                 If Int(i) = i Then
-                    Dim score As String = Format(i, "0")
-                    e.Graphics.DrawString(score, Font, Brushes.Black, interval2Curve(i) - adjustX, resizeH(400) + 10)
+                    Dim intervalNumber As String = Format(i, "0")
+                    e.Graphics.DrawString(intervalNumber, Font, Brushes.Black, interval2Curve(i) - adjustX, resizeH(400) + 10)
                 Else
-                    Dim score As String = Format(i, "0")
-                    e.Graphics.DrawString(score, Font, Brushes.Black, interval2Curve(i) - adjustX, resizeH(400) + 5)
+                    Dim intervalNumber As String = Format(i, "0")
+                    e.Graphics.DrawString(intervalNumber, Font, Brushes.Black, interval2Curve(i) - adjustX, resizeH(400) + 5)
                 End If
             Next
 
@@ -709,7 +709,7 @@ Partial Public Class Form2
                     Dim curvePoint As New PointF(interval2Curve(i + 1), free2Curve(maxYscoreFit, Form1.scoreFit(2, i + 1)))
                     point(item) = curvePoint
                 Next
-                e.Graphics.DrawLines(curve(2), point)
+                e.Graphics.DrawLines(linePens(2), point)
             End If
 
             If ComboBox4.Text.ToLower = "both" Then
@@ -719,7 +719,7 @@ Partial Public Class Form2
                 e.Graphics.FillRectangle(Brushes.White, X, Y, 50, 40)
                 e.Graphics.DrawRectangle(Pens.Gray, X, Y, 50, 40)
                 e.Graphics.DrawLine(Pens.Blue, X + 5, Y + 5, X + 45, Y + 5)
-                e.Graphics.DrawLine(curve(2), X + 5, Y + 25, X + 45, Y + 25)
+                e.Graphics.DrawLine(linePens(2), X + 5, Y + 25, X + 45, Y + 25)
 
                 Dim tempFont As Font
                 tempFont = New Font(fontFamily, 9, FontStyle.Regular, GraphicsUnit.Pixel)
@@ -889,7 +889,7 @@ Partial Public Class Form2
         End If
 
         For i As Integer = 1 To 4
-            curve(i).Dispose()
+            linePens(i).Dispose()
         Next
 
     End Sub

@@ -8,7 +8,7 @@ Partial Public Class Form2
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Dim selectedItem As Integer
+        Dim distType As Integer
         Dim g As Graphics
         ' The chart is drawn into this off-screen bitmap at the picture box size and written out
         ' as a GIF at the end.
@@ -258,15 +258,15 @@ Partial Public Class Form2
 
         '************************************************************************************************************************
         If ComboBox1.Text.ToLower = "all items" Then
-            ' selectedItem picks the item group for dist: 1 all items, 2 dichotomous only, 3
+            ' distType picks the item group for dist: 1 all items, 2 dichotomous only, 3
             ' polytomous only. Any other combo text leaves it at 0.
-            selectedItem = 1
+            distType = 1
         End If
         If ComboBox1.Text.ToLower = "dich.only" Then
-            selectedItem = 2
+            distType = 2
         End If
         If ComboBox1.Text.ToLower = "poly.only" Then
-            selectedItem = 3
+            distType = 3
         End If
 
         '************************************************************************************************************************************
@@ -280,8 +280,8 @@ Partial Public Class Form2
                 'draw upper vertical scale 
                 For k As Integer = 0 To 10
                     g.DrawLine(Pens.Black, 35, resizeH(k * 40), 40, resizeH(k * 40))    'draw lower vertical scale (tick)
-                    Dim score As String = Format$(1.1 - ((k + 1) * 0.1), "0.0")
-                    g.DrawString(score, Me.Font, Brushes.Black, 15, resizeH(k * 40) - 7)
+                    Dim prob As String = Format$(1.1 - ((k + 1) * 0.1), "0.0")
+                    g.DrawString(prob, Me.Font, Brushes.Black, 15, resizeH(k * 40) - 7)
                 Next
 
                 '**********            main horizontal line       ***********************
@@ -314,7 +314,7 @@ Partial Public Class Form2
                     Dim points(78) As PointF
                     For index As Integer = 0 To 78
                         Dim thetaD As Single = theta2Curve(Form1.distXaxisCDF(index + 1))
-                        Dim chance As Single = prob2Curve(Form1.dist(1, 2, selectedItem, index + 1))  'data starts from 1-79
+                        Dim chance As Single = prob2Curve(Form1.dist(1, 2, distType, index + 1))  'data starts from 1-79
                         Dim pointX As PointF = New PointF(thetaD, chance)
                         points(index) = pointX
                     Next
@@ -325,7 +325,7 @@ Partial Public Class Form2
                     Dim points(78) As PointF
                     For index As Integer = 0 To 78
                         Dim thetaD As Single = theta2Curve(Form1.distXaxisCDF(index + 1))
-                        Dim chance As Single = prob2Curve(Form1.dist(2, 2, selectedItem, index + 1))  'data starts from 1-79
+                        Dim chance As Single = prob2Curve(Form1.dist(2, 2, distType, index + 1))  'data starts from 1-79
                         Dim pointX As PointF = New PointF(thetaD, chance)
                         points(index) = pointX
                     Next
@@ -364,8 +364,8 @@ Partial Public Class Form2
                 'draw upper vertical scale 
                 For ab As Single = 0 To maxYPDF Step 0.1
                     g.DrawLine(Pens.Black, 35, free2Curve(maxYPDF, ab), 40, free2Curve(maxYPDF, ab))    'draw lower vertical scale (tick)
-                    Dim score As String = Format$(ab, "0.00")
-                    g.DrawString(score, Me.Font, Brushes.Black, 11, free2Curve(maxYPDF, ab) - 7)
+                    Dim freq As String = Format$(ab, "0.00")
+                    g.DrawString(freq, Me.Font, Brushes.Black, 11, free2Curve(maxYPDF, ab) - 7)
                 Next
 
                 '**********            main horizontal line       ***********************
@@ -397,23 +397,23 @@ Partial Public Class Form2
                     For i = 0 To 7  'draw PDF bars
                         ' Bar height is the pixel distance from the zero line to the value, and
                         ' the bar top sits at the value's y position.
-                        recY = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(1, 1, selectedItem, i + 1))
+                        recY = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1))
                         ' Each bar is one theta unit wide.
                         recX = (theta2Curve(1) - theta2Curve(0))
 
                         ' The left edge is half a theta unit before distXaxisPDF, so the bar is
                         ' centred on its x value. Single results are converted to the Integer
                         ' fields of Rectangle.
-                        Dim rec1 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(1, 1, selectedItem, i + 1)), recX, recY)
+                        Dim rec1 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1)), recX, recY)
 
                         rect1(i) = rec1
 
                         ' Simulated bars use the same geometry from dist(2,...). They are outlined
                         ' in red over the filled observed bars.
-                        recY = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(2, 1, selectedItem, i + 1))
+                        recY = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1))
                         recX = (theta2Curve(1) - theta2Curve(0))
 
-                        Dim rec2 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(2, 1, selectedItem, i + 1)), recX, recY)
+                        Dim rec2 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1)), recX, recY)
 
                         rect2(i) = rec2
                     Next
@@ -460,8 +460,8 @@ Partial Public Class Form2
 
                 For k As Integer = 0 To 10
                     g.DrawLine(Pens.Black, 35, resizeH(k * 40), 40, resizeH(k * 40))    'draw lower vertical scale (tick)
-                    Dim score As String = Format$(1.1 - ((k + 1) * 0.1), "0.0")
-                    g.DrawString(score, Me.Font, Brushes.Black, 15, resizeH(k * 40) - 7)
+                    Dim prob As String = Format$(1.1 - ((k + 1) * 0.1), "0.0")
+                    g.DrawString(prob, Me.Font, Brushes.Black, 15, resizeH(k * 40) - 7)
                 Next
 
                 '**********            main horizontal line       ***********************
@@ -503,9 +503,9 @@ Partial Public Class Form2
                     ' 1 the PDF series.
                     Dim points(Form1.maxScore) As PointF
                     For score As Integer = 0 To Form1.maxScore
-                        Dim theta As Single = score2Curve(Form1.distXaxis(score))
+                        Dim scoreX As Single = score2Curve(Form1.distXaxis(score))
                         Dim chance As Single = prob2Curve(Form1.abDist(1, 2, score))
-                        Dim pointX As PointF = New PointF(theta, chance)
+                        Dim pointX As PointF = New PointF(scoreX, chance)
                         points(score) = pointX
                     Next
                     g.DrawCurve(Pens.Blue, points)
@@ -514,9 +514,9 @@ Partial Public Class Form2
                 If ComboBox4.Text.ToLower = "expected" Or ComboBox4.Text.ToLower = "both" Then
                     Dim points(Form1.maxScore) As PointF
                     For score As Integer = 0 To Form1.maxScore
-                        Dim theta As Single = score2Curve(Form1.distXaxis(score))
+                        Dim scoreX As Single = score2Curve(Form1.distXaxis(score))
                         Dim chance As Single = prob2Curve(Form1.abDist(2, 2, score))
-                        Dim pointX As PointF = New PointF(theta, chance)
+                        Dim pointX As PointF = New PointF(scoreX, chance)
                         points(score) = pointX
                     Next
                     g.DrawCurve(linePens(2), points)
@@ -547,8 +547,8 @@ Partial Public Class Form2
                 'draw upper vertical scale 
                 For ab As Single = 0 To Form1.maxAb Step 0.01
                     g.DrawLine(Pens.Black, 35, free2Curve(Form1.maxAb, ab), 40, free2Curve(Form1.maxAb, ab))    'draw lower vertical scale (tick)
-                    Dim score As String = Format$(ab, "0.00")
-                    g.DrawString(score, Me.Font, Brushes.Black, 11, free2Curve(Form1.maxAb, ab) - 7)
+                    Dim freq As String = Format$(ab, "0.00")
+                    g.DrawString(freq, Me.Font, Brushes.Black, 11, free2Curve(Form1.maxAb, ab) - 7)
                 Next
 
                 '**********            main horizontal line       ***********************
@@ -583,9 +583,9 @@ Partial Public Class Form2
                 If ComboBox4.Text.ToLower = "observed" Or ComboBox4.Text.ToLower = "both" Then
                     Dim points(Form1.maxScore) As PointF
                     For score As Integer = 0 To Form1.maxScore
-                        Dim theta As Single = score2Curve(Form1.distXaxis(score))
+                        Dim scoreX As Single = score2Curve(Form1.distXaxis(score))
                         Dim chance As Single = free2Curve(Form1.maxAb, Form1.abDist(1, 1, score))
-                        Dim pointX As PointF = New PointF(theta, chance)
+                        Dim pointX As PointF = New PointF(scoreX, chance)
                         points(score) = pointX
                     Next
                     ' Straight segments join the PDF points. DrawLines needs at least two points,
@@ -596,9 +596,9 @@ Partial Public Class Form2
                 If ComboBox4.Text.ToLower = "expected" Or ComboBox4.Text.ToLower = "both" Then
                     Dim points(Form1.maxScore) As PointF
                     For score As Integer = 0 To Form1.maxScore
-                        Dim theta As Single = score2Curve(Form1.distXaxis(score))
+                        Dim scoreX As Single = score2Curve(Form1.distXaxis(score))
                         Dim chance As Single = free2Curve(Form1.maxAb, Form1.abDist(2, 1, score))
-                        Dim pointX As PointF = New PointF(theta, chance)
+                        Dim pointX As PointF = New PointF(scoreX, chance)
                         points(score) = pointX
                     Next
                     g.DrawLines(linePens(2), points)
@@ -675,9 +675,9 @@ Partial Public Class Form2
                 For i As Integer = 0 To Form1.numItems - 1
 
                     Dim chiD As Single = free2Curve(maxYitemFit, Form1.itemFit(1, i + 1))        'data starts from 1
-                    Dim item As Single = item2Curve(i + 1)
+                    Dim itemX As Single = item2Curve(i + 1)
                     Dim pointX As PointF
-                    pointX = New PointF(item, chiD)
+                    pointX = New PointF(itemX, chiD)
                     points(i) = pointX
                     ' Each point is labelled with its item number in the series colour.
                     g.DrawString(CStr(i + 1), Me.Font, Brushes.Blue, pointX)
@@ -690,9 +690,9 @@ Partial Public Class Form2
                 For i As Integer = 0 To Form1.numItems - 1
 
                     Dim chiD As Single = free2Curve(maxYitemFit, Form1.itemFit(2, i + 1))         'data starts from 1
-                    Dim item As Single = item2Curve(i + 1)
+                    Dim itemX As Single = item2Curve(i + 1)
                     Dim pointX As PointF
-                    pointX = New PointF(item, chiD)
+                    pointX = New PointF(itemX, chiD)
                     points(i) = pointX
                     g.DrawString(CStr(i + 1), Me.Font, Brushes.Red, pointX)
                 Next
@@ -744,11 +744,11 @@ Partial Public Class Form2
                 Else : length = 5
                 End If
                 If Int(interval) = interval Then
-                    Dim score As String = Format$(interval, "0")
-                    g.DrawString(score, Me.Font, Brushes.Black, interval2Curve(interval) - length, resizeH(400) + 10)
+                    Dim intervalNumber As String = Format$(interval, "0")
+                    g.DrawString(intervalNumber, Me.Font, Brushes.Black, interval2Curve(interval) - length, resizeH(400) + 10)
                 Else
-                    Dim score As String = Format$(interval, "0")
-                    g.DrawString(score, Me.Font, Brushes.Black, interval2Curve(interval) - length, resizeH(400) + 5)
+                    Dim intervalNumber As String = Format$(interval, "0")
+                    g.DrawString(intervalNumber, Me.Font, Brushes.Black, interval2Curve(interval) - length, resizeH(400) + 5)
                 End If
 
             Next
@@ -766,9 +766,9 @@ Partial Public Class Form2
                 For i As Integer = 0 To Form1.numIntervals - 1
                     j += 1
                     Dim chiD As Single = free2Curve(maxYscoreFit, Form1.scoreFit(1, i + 1))         'data starts from 1
-                    Dim interval1 As Single = interval2Curve(i + 1)
+                    Dim intervalX As Single = interval2Curve(i + 1)
                     Dim pointX As PointF
-                    pointX = New PointF(interval1, chiD)
+                    pointX = New PointF(intervalX, chiD)
                     points(j) = pointX
                 Next
                 g.DrawLines(Pens.Blue, points)
@@ -780,9 +780,9 @@ Partial Public Class Form2
                 For i As Integer = 0 To Form1.numIntervals - 1
                     j += 1
                     Dim chiD As Single = free2Curve(maxYscoreFit, Form1.scoreFit(2, i + 1))         'data starts from 1
-                    Dim interval1 As Single = interval2Curve(i + 1)
+                    Dim intervalX As Single = interval2Curve(i + 1)
                     Dim pointX As PointF
-                    pointX = New PointF(interval1, chiD)
+                    pointX = New PointF(intervalX, chiD)
                     points(j) = pointX
                 Next
                 g.DrawLines(linePens(2), points)
