@@ -68,12 +68,12 @@ Partial Public Class Form2
 
             ' Probability axis: ticks 40 design units apart over the 0–400 range passed to
             ' resizeH. The label is 1.0 - i*0.1, so i=0 gives 1.0 and i=10 gives 0.0.
-            e.Graphics.DrawString("Prob.", Font, Brushes.Black, 10, CInt(curveTop - 19))
+            e.Graphics.DrawString("Prob.", Font, Brushes.Black, 10, curveTop - 19)
             e.Graphics.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400))
             For i = 0 To 10
                 e.Graphics.DrawLine(Pens.Black, 35, resizeH(i * 40), 40, resizeH(i * 40))
                 Dim prob As String = Format(1.1 - (i + 1) * 0.1, "0.0")
-                e.Graphics.DrawString(prob, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
+                e.Graphics.DrawString(prob, Font, Brushes.Black, 15, resizeH(i * 40) - 7)
             Next
 
             e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -111,10 +111,10 @@ Partial Public Class Form2
                     ' In cb, first index 1 holds values on the probability scale and 0 holds the
                     ' theta position. Component 1 is drawn as a circle, and components 2 and 3 are
                     ' the ends of the vertical bar.
-                    curveA = CType(prob2Curve(Form1.cb(1, currentItem, 0, 1, i)), Single)
-                    curveB = CType(prob2Curve(Form1.cb(1, currentItem, 0, 2, i)), Single)
-                    curveC = CType(prob2Curve(Form1.cb(1, currentItem, 0, 3, i)), Single)
-                    CurveXPos = CType(theta2Curve(Form1.cb(0, currentItem, 0, 0, i)), Single)
+                    curveA = prob2Curve(Form1.cb(1, currentItem, 0, 1, i))
+                    curveB = prob2Curve(Form1.cb(1, currentItem, 0, 2, i))
+                    curveC = prob2Curve(Form1.cb(1, currentItem, 0, 3, i))
+                    CurveXPos = theta2Curve(Form1.cb(0, currentItem, 0, 0, i))
                     e.Graphics.DrawLine(Pens.Black, CurveXPos, curveB, CurveXPos, curveC)
                     e.Graphics.DrawEllipse(Pens.Red, CurveXPos - 3, curveA - 3, 6, 6)
                 Next
@@ -143,10 +143,10 @@ Partial Public Class Form2
                     ' Same skip rule as the 3PLM branch, but read from the selected (or
                     ' aggregated) category.
                     If Form1.cb(1, currentItem, currentCate, 1, i) = 0 And Form1.cb(1, currentItem, currentCate, 2, i) = 0 And Form1.cb(1, currentItem, currentCate, 3, i) = 0 Then Continue For
-                    curveA = CType(prob2Curve(Form1.cb(1, currentItem, currentCate, 1, i)), Single)
-                    curveB = CType(prob2Curve(Form1.cb(1, currentItem, currentCate, 2, i)), Single)
-                    curveC = CType(prob2Curve(Form1.cb(1, currentItem, currentCate, 3, i)), Single)
-                    CurveXPos = CType(theta2Curve(Form1.cb(0, currentItem, currentCate, 0, i)), Single)
+                    curveA = prob2Curve(Form1.cb(1, currentItem, currentCate, 1, i))
+                    curveB = prob2Curve(Form1.cb(1, currentItem, currentCate, 2, i))
+                    curveC = prob2Curve(Form1.cb(1, currentItem, currentCate, 3, i))
+                    CurveXPos = theta2Curve(Form1.cb(0, currentItem, currentCate, 0, i))
                     e.Graphics.DrawLine(Pens.Black, CurveXPos, curveB, CurveXPos, curveC)
                     e.Graphics.DrawEllipse(Pens.Red, CurveXPos - 3, curveA - 3, 6, 6)
                 Next
@@ -166,9 +166,9 @@ Partial Public Class Form2
                 Dim standR As String = Format(0 - i, "0")
                 ' Negative labels start 3 px further left so the minus sign fits beside the axis.
                 If CDbl(standR) < 0 Then
-                    e.Graphics.DrawString(standR, Font, Brushes.Black, CInt(12), resizeH((i + 5) * 40) - 7)
+                    e.Graphics.DrawString(standR, Font, Brushes.Black, 12, resizeH((i + 5) * 40) - 7)
                 Else
-                    e.Graphics.DrawString(standR, Font, Brushes.Black, CInt(15), resizeH((i + 5) * 40) - 7)
+                    e.Graphics.DrawString(standR, Font, Brushes.Black, 15, resizeH((i + 5) * 40) - 7)
                 End If
             Next
 
@@ -211,11 +211,11 @@ Partial Public Class Form2
                 If Form1.model(currentItem).ToUpper = "3PLM" Then
                     ' For 3PLM the sr slot is currentCate - 1, not the 0 used for cb. For example,
                     ' currentCate 1 reads sr slot 0.
-                    curveY = CType(sr2Curve(Form1.sr(1, currentItem, currentCate - 1, i)), Single)
-                    CurveXPos = CType(theta2Curve(Form1.sr(0, currentItem, currentCate - 1, i)), Single)
+                    curveY = sr2Curve(Form1.sr(1, currentItem, currentCate - 1, i))
+                    CurveXPos = theta2Curve(Form1.sr(0, currentItem, currentCate - 1, i))
                 Else
-                    curveY = CType(sr2Curve(Form1.sr(1, currentItem, currentCate, i)), Single)
-                    CurveXPos = CType(theta2Curve(Form1.sr(0, currentItem, currentCate, i)), Single)
+                    curveY = sr2Curve(Form1.sr(1, currentItem, currentCate, i))
+                    CurveXPos = theta2Curve(Form1.sr(0, currentItem, currentCate, i))
                 End If
 
                 e.Graphics.DrawEllipse(Pens.Red, CurveXPos - 3, curveY - 3, 6, 6)
@@ -239,7 +239,7 @@ Partial Public Class Form2
                 For i = 0 To 10
                     e.Graphics.DrawLine(Pens.Black, 35, resizeH(i * 40), 40, resizeH(i * 40))
                     Dim prob As String = Format(1.1 - (i + 1) * 0.1, "0.0")
-                    e.Graphics.DrawString(prob, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
+                    e.Graphics.DrawString(prob, Font, Brushes.Black, 15, resizeH(i * 40) - 7)
                 Next
 
                 e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -300,9 +300,9 @@ Partial Public Class Form2
                     Dim text As String
 
                     text = "Observed"
-                    e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
+                    e.Graphics.DrawString(text, tempFont, Brushes.Blue, X + 3, Y + 7)
                     text = "Simulated"
-                    e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                    e.Graphics.DrawString(text, tempFont, Brushes.Red, X + 3, Y + 27)
                     tempFont.Dispose()
                 End If
 
@@ -319,7 +319,7 @@ Partial Public Class Form2
                 For i As Single = 0 To maxYPDF Step 0.1
                     e.Graphics.DrawLine(Pens.Black, 35, free2Curve(maxYPDF, i), 40, free2Curve(maxYPDF, i))
                     Dim freq As String = Format(i, "0.00")
-                    e.Graphics.DrawString(freq, Font, Brushes.Black, CInt(11), free2Curve(maxYPDF, i) - 7)
+                    e.Graphics.DrawString(freq, Font, Brushes.Black, 11, free2Curve(maxYPDF, i) - 7)
                 Next
 
                 e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -347,14 +347,14 @@ Partial Public Class Form2
                         ' Width is one unit of the horizontal scale, and the left edge sits half a
                         ' unit left of distXaxisPDF, so each of the 8 bars is centred on its
                         ' point. dist is read 1-based, at indexes 1 to 8.
-                        Dim aHeight As Integer = CInt(free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1)))
-                        Dim aWidth As Integer = CInt(theta2Curve(1) - theta2Curve(0))
-                        Dim rect As New Rectangle(CInt(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5)), CInt(free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1))), aWidth, aHeight)
+                        Dim aHeight As Integer = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1))
+                        Dim aWidth As Integer = theta2Curve(1) - theta2Curve(0)
+                        Dim rect As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1)), aWidth, aHeight)
                         pdfBar(i) = rect
 
-                        aHeight = CInt(free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1)))
-                        aWidth = CInt(theta2Curve(1) - theta2Curve(0))
-                        Dim rect2 As New Rectangle(CInt(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5)), CInt(free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1))), aWidth, aHeight)
+                        aHeight = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1))
+                        aWidth = theta2Curve(1) - theta2Curve(0)
+                        Dim rect2 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1)), aWidth, aHeight)
                         pdfBar2(i) = rect2
                     Next
 
@@ -382,9 +382,9 @@ Partial Public Class Form2
                     Dim text As String
 
                     text = "Observed"
-                    e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
+                    e.Graphics.DrawString(text, tempFont, Brushes.Blue, X + 3, Y + 7)
                     text = "Simulated"
-                    e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                    e.Graphics.DrawString(text, tempFont, Brushes.Red, X + 3, Y + 27)
                     tempFont.Dispose()
                 End If
 
@@ -401,7 +401,7 @@ Partial Public Class Form2
                 For i = 0 To 10
                     e.Graphics.DrawLine(Pens.Black, 35, resizeH(i * 40), 40, resizeH(i * 40))
                     Dim prob As String = Format(1.1 - (i + 1) * 0.1, "0.0")
-                    e.Graphics.DrawString(prob, Font, Brushes.Black, CInt(15), resizeH(i * 40) - 7)
+                    e.Graphics.DrawString(prob, Font, Brushes.Black, 15, resizeH(i * 40) - 7)
                 Next
 
                 e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
@@ -474,9 +474,9 @@ Partial Public Class Form2
                     Dim text As String
 
                     text = "Observed"
-                    e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
+                    e.Graphics.DrawString(text, tempFont, Brushes.Blue, X + 3, Y + 7)
                     text = "Expected"
-                    e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                    e.Graphics.DrawString(text, tempFont, Brushes.Red, X + 3, Y + 27)
                     tempFont.Dispose()
                 End If
 
@@ -489,7 +489,7 @@ Partial Public Class Form2
                 For i As Single = 0 To Form1.maxAb Step 0.01
                     e.Graphics.DrawLine(Pens.Black, 35, free2Curve(Form1.maxAb, i), 40, free2Curve(Form1.maxAb, i))
                     Dim freq As String = Format(i, "0.00")
-                    e.Graphics.DrawString(freq, Font, Brushes.Black, CInt(11), free2Curve(Form1.maxAb, i) - 7)
+                    e.Graphics.DrawString(freq, Font, Brushes.Black, 11, free2Curve(Form1.maxAb, i) - 7)
                 Next
                 e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
 
@@ -552,9 +552,9 @@ Partial Public Class Form2
                     Dim text As String
 
                     text = "Observed"
-                    e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
+                    e.Graphics.DrawString(text, tempFont, Brushes.Blue, X + 3, Y + 7)
                     text = "Expected"
-                    e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                    e.Graphics.DrawString(text, tempFont, Brushes.Red, X + 3, Y + 27)
                     tempFont.Dispose()
                 End If
 
@@ -569,7 +569,7 @@ Partial Public Class Form2
         If RadioButton4.Checked = True And ComboBox2.Text.ToLower = "item" Then
 
             'Item fit
-            e.Graphics.DrawString("Chi^2", Font, Brushes.Black, 10, CInt(curveTop - 19))
+            e.Graphics.DrawString("Chi^2", Font, Brushes.Black, 10, curveTop - 19)
             e.Graphics.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400))
             ' The step comes from OptInterval. It must be positive, because a For loop with Step 0
             ' never ends.
@@ -642,9 +642,9 @@ Partial Public Class Form2
                 Dim text As String
 
                 text = "Observed"
-                e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
+                e.Graphics.DrawString(text, tempFont, Brushes.Blue, X + 3, Y + 7)
                 text = "Simulated"
-                e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                e.Graphics.DrawString(text, tempFont, Brushes.Red, X + 3, Y + 27)
                 tempFont.Dispose()
             End If
 
@@ -654,7 +654,7 @@ Partial Public Class Form2
         'Score Fit
         If RadioButton4.Checked = True And ComboBox2.Text.ToLower = "score" Then
 
-            e.Graphics.DrawString("Chi^2", Font, Brushes.Black, 10, CInt(curveTop - 19))
+            e.Graphics.DrawString("Chi^2", Font, Brushes.Black, 10, curveTop - 19)
             e.Graphics.DrawLine(Pens.Black, 40, curveTop, 40, resizeH(400))
             ' Same scaling rule as the item fit axis, using maxYscoreFit.
             For i As Single = 0 To maxYscoreFit Step OptInterval(maxYscoreFit)
@@ -726,9 +726,9 @@ Partial Public Class Form2
                 Dim text As String
 
                 text = "Observed"
-                e.Graphics.DrawString(text, tempFont, Brushes.Blue, CInt(X + 3), CInt(Y + 7))
+                e.Graphics.DrawString(text, tempFont, Brushes.Blue, X + 3, Y + 7)
                 text = "Simulated"
-                e.Graphics.DrawString(text, tempFont, Brushes.Red, CInt(X + 3), CInt(Y + 27))
+                e.Graphics.DrawString(text, tempFont, Brushes.Red, X + 3, Y + 27)
                 tempFont.Dispose()
             End If
 

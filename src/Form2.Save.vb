@@ -44,8 +44,8 @@ Partial Public Class Form2
         If Me.CheckBox1.Checked = True Then
             ' The top of the y axis moves down to 40 when titles are on, leaving room for the
             ' title at y=1 and the header at y=20.
-            curveTop = CInt(40)
-        Else : curveTop = CInt(20)
+            curveTop = 40
+        Else : curveTop = 20
         End If
 
         ' Only slots 1 to 4 are filled. Slot 2 (red dashed) draws simulated or expected series and
