@@ -34,14 +34,13 @@ Partial Public Class Form2
         Dim k As Single
         Dim a, denom As Single
         Dim b(), p(99), nm(99), num(99) As Single
-        Dim Pk(,), pkForH(,) As Single
+        Dim Pk(,) As Single
         Dim points() As PointF
         i = -1
         ' Rows 0 to cate-1 hold category probabilities. Row cate accumulates the expected score,
         ' which starts at 0 from this ReDim and is then divided by the top category index cate-1.
         ' For example, an expected score of 1.5 with categories 0 to 3 gives 0.5.
         ReDim Pk(Form1.cate(currentItem), 80)
-        ReDim pkForH(Form1.cate(currentItem), 80)
         a = Form1.a(currentItem)
         ' b, p, nm and num have 100 slots, and b is filled up to index cate, so an item can have
         ' at most 99 categories.
@@ -101,15 +100,14 @@ Partial Public Class Form2
 
         Dim i As Integer
         Dim k As Single
-        Dim a, denom, pstar As Single
+        Dim a, denom As Single
         Dim b(), p(99), nm(99), num(99) As Single
-        Dim Pk(,), pkForH(,) As Single
+        Dim Pk(,) As Single
         Dim points() As PointF
         i = -1
         ' As in plotPCM, row cate accumulates the expected score from 0 and is scaled by cate-1
         ' into the 0 to 1 range.
         ReDim Pk(Form1.cate(currentItem), 80)
-        ReDim pkForH(Form1.cate(currentItem), 80)
         a = Form1.a(currentItem)
         ReDim b(99)
 
@@ -122,11 +120,10 @@ Partial Public Class Form2
             denom = 0
             b(0) = 0
             For cat = 0 To Form1.cate(currentItem) - 1
-                pstar = b(cat)
                 If cat = 0 Then
                     p(cat) = 1
                 Else
-                    p(cat) = 1 / (1 + Math.Exp(-Form1.scalingD * a * (k - pstar)))
+                    p(cat) = 1 / (1 + Math.Exp(-Form1.scalingD * a * (k - b(cat))))
                     ' p(cat) is the chance of reaching at least category cat, with p(0) = 1, so
                     ' category cat-1 gets p(cat-1) - p(cat). For example, 1, 0.7, 0.2 gives 0.3
                     ' and 0.5.
@@ -167,11 +164,10 @@ Partial Public Class Form2
         Dim i As Integer
         Dim k As Single
         Dim a(), b(), p(99), nm(99), num(99) As Single
-        Dim Pk(,), pkForH(,) As Single
+        Dim Pk(,) As Single
         Dim points() As PointF
         i = -1
         ReDim Pk(Form1.cate(currentItem), 80)
-        ReDim pkForH(Form1.cate(currentItem) - 1, 80)
         ReDim a(99)
         ReDim b(99)
 

@@ -266,20 +266,16 @@ Partial Public Class Form2
                     ' second dist index 2 holds the cumulative values, and the first index picks
                     ' observed (1) or simulated (2).
                     Dim point(0 To 78) As PointF
-                    Dim curvePoint As PointF
                     For i As Integer = 0 To 78
-                        curvePoint = New PointF(theta2Curve(Form1.distXaxisCDF(i + 1)), prob2Curve(Form1.dist(1, 2, distType, i + 1)))
-                        point(i) = curvePoint
+                        point(i) = New PointF(theta2Curve(Form1.distXaxisCDF(i + 1)), prob2Curve(Form1.dist(1, 2, distType, i + 1)))
                     Next
                     e.Graphics.DrawCurve(Pens.Blue, point)
 
                 End If
                 If ComboBox4.Text.ToLower = "simulated" Or ComboBox4.Text.ToLower = "both" Then
                     Dim point(0 To 78) As PointF
-                    Dim curvePoint As PointF
                     For i As Integer = 0 To 78
-                        curvePoint = New PointF(theta2Curve(Form1.distXaxisCDF(i + 1)), prob2Curve(Form1.dist(2, 2, distType, i + 1)))
-                        point(i) = curvePoint
+                        point(i) = New PointF(theta2Curve(Form1.distXaxisCDF(i + 1)), prob2Curve(Form1.dist(2, 2, distType, i + 1)))
                     Next
                     e.Graphics.DrawCurve(linePens(2), point)
                 End If
@@ -439,22 +435,18 @@ Partial Public Class Form2
                 If ComboBox4.Text.ToLower = "observed" Or ComboBox4.Text.ToLower = "both" Then
                     ' maxScore + 1 points, from score 0 upward. Score 0 gets a point but no tick.
                     Dim point(0 To Form1.maxScore) As PointF
-                    Dim curvePoint As PointF
                     For i As Integer = 0 To Form1.maxScore
                         ' In abDist, first index 1 is observed and 2 is expected. Middle index 2
                         ' is cumulative and 1 is relative frequency.
-                        curvePoint = New PointF(score2Curve(Form1.distXaxis(i)), prob2Curve(Form1.abDist(1, 2, i)))
-                        point(i) = curvePoint
+                        point(i) = New PointF(score2Curve(Form1.distXaxis(i)), prob2Curve(Form1.abDist(1, 2, i)))
                     Next
                     e.Graphics.DrawCurve(Pens.Blue, point)
 
                 End If
                 If ComboBox4.Text.ToLower = "expected" Or ComboBox4.Text.ToLower = "both" Then
                     Dim point(0 To Form1.maxScore) As PointF
-                    Dim curvePoint As PointF
                     For i As Integer = 0 To Form1.maxScore
-                        curvePoint = New PointF(score2Curve(Form1.distXaxis(i)), prob2Curve(Form1.abDist(2, 2, i)))
-                        point(i) = curvePoint
+                        point(i) = New PointF(score2Curve(Form1.distXaxis(i)), prob2Curve(Form1.abDist(2, 2, i)))
                     Next
                     e.Graphics.DrawCurve(linePens(2), point)
                 End If
@@ -518,10 +510,8 @@ Partial Public Class Form2
 
                 If ComboBox4.Text.ToLower = "observed" Or ComboBox4.Text.ToLower = "both" Then
                     Dim point(0 To Form1.maxScore) As PointF
-                    Dim curvePoint As PointF
                     For i As Integer = 0 To Form1.maxScore
-                        curvePoint = New PointF(score2Curve(Form1.distXaxis(i)), free2Curve(Form1.maxAb, Form1.abDist(1, 1, i)))
-                        point(i) = curvePoint
+                        point(i) = New PointF(score2Curve(Form1.distXaxis(i)), free2Curve(Form1.maxAb, Form1.abDist(1, 1, i)))
                     Next
                     ' DrawLines joins the points with straight segments, so the line never leaves
                     ' the range of the plotted values, unlike the spline DrawCurve draws.
@@ -530,10 +520,8 @@ Partial Public Class Form2
                 End If
                 If ComboBox4.Text.ToLower = "expected" Or ComboBox4.Text.ToLower = "both" Then
                     Dim point(0 To Form1.maxScore) As PointF
-                    Dim curvePoint As PointF
                     For i As Integer = 0 To Form1.maxScore
-                        curvePoint = New PointF(score2Curve(Form1.distXaxis(i)), free2Curve(Form1.maxAb, Form1.abDist(2, 1, i)))
-                        point(i) = curvePoint
+                        point(i) = New PointF(score2Curve(Form1.distXaxis(i)), free2Curve(Form1.maxAb, Form1.abDist(2, 1, i)))
                     Next
                     e.Graphics.DrawLines(linePens(2), point)
                 End If
@@ -690,24 +678,18 @@ Partial Public Class Form2
 
             If ComboBox4.Text.ToLower = "observed" Or ComboBox4.Text.ToLower = "both" Then
                 Dim point(0 To Form1.numIntervals - 1) As PointF
-                Dim item As Integer = -1
                 For i As Integer = 0 To Form1.numIntervals - 1
-                    item += 1
                     ' scoreFit is read by interval number 1 to numIntervals. First index 1 is
                     ' observed and 2 is simulated.
-                    Dim curvePoint As New PointF(interval2Curve(i + 1), free2Curve(maxYscoreFit, Form1.scoreFit(1, i + 1)))
-                    point(item) = curvePoint
+                    point(i) = New PointF(interval2Curve(i + 1), free2Curve(maxYscoreFit, Form1.scoreFit(1, i + 1)))
                 Next
                 ' Like the item plot, DrawLines needs numIntervals of at least 2.
                 e.Graphics.DrawLines(Pens.Blue, point)
             End If
             If ComboBox4.Text.ToLower = "simulated" Or ComboBox4.Text.ToLower = "both" Then
                 Dim point(0 To Form1.numIntervals - 1) As PointF
-                Dim item As Integer = -1
                 For i As Integer = 0 To Form1.numIntervals - 1
-                    item += 1
-                    Dim curvePoint As New PointF(interval2Curve(i + 1), free2Curve(maxYscoreFit, Form1.scoreFit(2, i + 1)))
-                    point(item) = curvePoint
+                    point(i) = New PointF(interval2Curve(i + 1), free2Curve(maxYscoreFit, Form1.scoreFit(2, i + 1)))
                 Next
                 e.Graphics.DrawLines(linePens(2), point)
             End If
@@ -866,12 +848,11 @@ Partial Public Class Form2
             ' limits the text length.
             Dim text As String = "Relative Frequency"
             Dim rectangle As New RectangleF(0, 0, 120, 12)
-            Dim g As Graphics = e.Graphics
             ' The transform stays on e.Graphics, so anything drawn after it would also be rotated.
             ' These axis labels must stay the last drawing steps.
-            g.TranslateTransform(1, PictureBox1.Height / 2 + 50)
-            g.RotateTransform(270)
-            g.DrawString(text, Font, Brushes.Black, rectangle)
+            e.Graphics.TranslateTransform(1, PictureBox1.Height / 2 + 50)
+            e.Graphics.RotateTransform(270)
+            e.Graphics.DrawString(text, Font, Brushes.Black, rectangle)
 
         End If
 
@@ -879,12 +860,11 @@ Partial Public Class Form2
 
             Dim text As String = "Standardized Residual"
             Dim rectangle As New RectangleF(0, 0, 140, 12)
-            Dim g As Graphics = e.Graphics
             ' The offset is 10 px more than the 50 above because this label box is 20 px longer
             ' (140 px).
-            g.TranslateTransform(1, PictureBox1.Height / 2 + 60)
-            g.RotateTransform(270)
-            g.DrawString(text, Font, Brushes.Black, rectangle)
+            e.Graphics.TranslateTransform(1, PictureBox1.Height / 2 + 60)
+            e.Graphics.RotateTransform(270)
+            e.Graphics.DrawString(text, Font, Brushes.Black, rectangle)
 
         End If
 

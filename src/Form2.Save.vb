@@ -315,8 +315,7 @@ Partial Public Class Form2
                     For index As Integer = 0 To 78
                         Dim thetaD As Single = theta2Curve(Form1.distXaxisCDF(index + 1))
                         Dim chance As Single = prob2Curve(Form1.dist(1, 2, distType, index + 1))  'data starts from 1-79
-                        Dim pointX As PointF = New PointF(thetaD, chance)
-                        points(index) = pointX
+                        points(index) = New PointF(thetaD, chance)
                     Next
                     g.DrawCurve(Pens.Blue, points)
                 End If
@@ -326,8 +325,7 @@ Partial Public Class Form2
                     For index As Integer = 0 To 78
                         Dim thetaD As Single = theta2Curve(Form1.distXaxisCDF(index + 1))
                         Dim chance As Single = prob2Curve(Form1.dist(2, 2, distType, index + 1))  'data starts from 1-79
-                        Dim pointX As PointF = New PointF(thetaD, chance)
-                        points(index) = pointX
+                        points(index) = New PointF(thetaD, chance)
                     Next
                     g.DrawCurve(linePens(2), points)
                 End If
@@ -505,8 +503,7 @@ Partial Public Class Form2
                     For score As Integer = 0 To Form1.maxScore
                         Dim scoreX As Single = score2Curve(Form1.distXaxis(score))
                         Dim chance As Single = prob2Curve(Form1.abDist(1, 2, score))
-                        Dim pointX As PointF = New PointF(scoreX, chance)
-                        points(score) = pointX
+                        points(score) = New PointF(scoreX, chance)
                     Next
                     g.DrawCurve(Pens.Blue, points)
                 End If
@@ -516,8 +513,7 @@ Partial Public Class Form2
                     For score As Integer = 0 To Form1.maxScore
                         Dim scoreX As Single = score2Curve(Form1.distXaxis(score))
                         Dim chance As Single = prob2Curve(Form1.abDist(2, 2, score))
-                        Dim pointX As PointF = New PointF(scoreX, chance)
-                        points(score) = pointX
+                        points(score) = New PointF(scoreX, chance)
                     Next
                     g.DrawCurve(linePens(2), points)
                 End If
@@ -585,8 +581,7 @@ Partial Public Class Form2
                     For score As Integer = 0 To Form1.maxScore
                         Dim scoreX As Single = score2Curve(Form1.distXaxis(score))
                         Dim chance As Single = free2Curve(Form1.maxAb, Form1.abDist(1, 1, score))
-                        Dim pointX As PointF = New PointF(scoreX, chance)
-                        points(score) = pointX
+                        points(score) = New PointF(scoreX, chance)
                     Next
                     ' Straight segments join the PDF points. DrawLines needs at least two points,
                     ' so maxScore must be at least 1.
@@ -598,8 +593,7 @@ Partial Public Class Form2
                     For score As Integer = 0 To Form1.maxScore
                         Dim scoreX As Single = score2Curve(Form1.distXaxis(score))
                         Dim chance As Single = free2Curve(Form1.maxAb, Form1.abDist(2, 1, score))
-                        Dim pointX As PointF = New PointF(scoreX, chance)
-                        points(score) = pointX
+                        points(score) = New PointF(scoreX, chance)
                     Next
                     g.DrawLines(linePens(2), points)
                 End If
@@ -762,28 +756,20 @@ Partial Public Class Form2
                 ' One point per score interval, read from scoreFit index 1 up. At least two
                 ' intervals are needed for DrawLines.
                 Dim points(Form1.numIntervals - 1) As PointF
-                Dim j As Integer = -1
                 For i As Integer = 0 To Form1.numIntervals - 1
-                    j += 1
                     Dim chiD As Single = free2Curve(maxYscoreFit, Form1.scoreFit(1, i + 1))         'data starts from 1
                     Dim intervalX As Single = interval2Curve(i + 1)
-                    Dim pointX As PointF
-                    pointX = New PointF(intervalX, chiD)
-                    points(j) = pointX
+                    points(i) = New PointF(intervalX, chiD)
                 Next
                 g.DrawLines(Pens.Blue, points)
             End If
 
             If ComboBox4.Text.ToLower = "simulated" Or ComboBox4.Text.ToLower = "both" Then
                 Dim points(Form1.numIntervals - 1) As PointF
-                Dim j As Integer = -1
                 For i As Integer = 0 To Form1.numIntervals - 1
-                    j += 1
                     Dim chiD As Single = free2Curve(maxYscoreFit, Form1.scoreFit(2, i + 1))         'data starts from 1
                     Dim intervalX As Single = interval2Curve(i + 1)
-                    Dim pointX As PointF
-                    pointX = New PointF(intervalX, chiD)
-                    points(j) = pointX
+                    points(i) = New PointF(intervalX, chiD)
                 Next
                 g.DrawLines(linePens(2), points)
             End If
@@ -922,28 +908,24 @@ Partial Public Class Form2
         If Me.RadioButton3.Checked = True Or Me.RadioButton5.Checked = True Then 'score distribution
             Dim yLabel As String = "Relative Frequency"
             Dim rect As New RectangleF(0, 0, 120, 12)
-            ' pdf is a second name for the same Graphics object as g, not a copy, so the
-            ' transforms below apply to g.
-            Dim pdf As Graphics = g
             ' Translate and rotate act on g itself, and the transform is never reset. Every later
             ' draw call would come out turned, so this label and the one below must stay the last
             ' drawing before the save.
-            pdf.TranslateTransform(1, PictureBox1.Height / 2 + 50)
+            g.TranslateTransform(1, PictureBox1.Height / 2 + 50)
             ' Rotating by 270 degrees makes the text run bottom to top. Its 120-pixel box starts
             ' 50 pixels below the vertical middle, so the label ends about 70 pixels above it.
-            pdf.RotateTransform(270)
-            pdf.DrawString(yLabel, Me.Font, Brushes.Black, rect)
+            g.RotateTransform(270)
+            g.DrawString(yLabel, Me.Font, Brushes.Black, rect)
         End If
 
         If Me.RadioButton2.Checked = True Then
             Dim yLabel As String = "Standardized Residual"
             Dim rect As New RectangleF(0, 0, 140, 12)
-            Dim pdf As Graphics = g
             ' Same as the label above, but the box is 140 pixels wide and starts 60 pixels lower,
             ' to fit the longer text.
-            pdf.TranslateTransform(1, PictureBox1.Height / 2 + 60)
-            pdf.RotateTransform(270)
-            pdf.DrawString(yLabel, Me.Font, Brushes.Black, rect)
+            g.TranslateTransform(1, PictureBox1.Height / 2 + 60)
+            g.RotateTransform(270)
+            g.DrawString(yLabel, Me.Font, Brushes.Black, rect)
         End If
 
         ' Only GIF is offered. The file is written only when the dialog returns OK with a
