@@ -334,35 +334,30 @@ Partial Public Class Form2
                 Next
                 e.Graphics.DrawString("Standardized Residual", Font, Brushes.Black, PictureBox1.Width / 2 - 35, resizeH(400) + 23)
 
+                Dim pdfBar(0 To 7), pdfBar2(0 To 7) As RectangleF
+                For i As Integer = 0 To 7
+                    ' Bar height is the pixel distance from the value-0 baseline to the value.
+                    ' Width is one unit of the horizontal scale, and the left edge sits half a
+                    ' unit left of distXaxisPDF, so each of the 8 bars is centred on its
+                    ' point. dist is read 1-based, at indexes 1 to 8.
+                    Dim aHeight As Integer = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1))
+                    Dim aWidth As Integer = theta2Curve(1) - theta2Curve(0)
+                    Dim rect As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1)), aWidth, aHeight)
+                    pdfBar(i) = rect
 
-                If True Then
+                    aHeight = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1))
+                    aWidth = theta2Curve(1) - theta2Curve(0)
+                    Dim rect2 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1)), aWidth, aHeight)
+                    pdfBar2(i) = rect2
+                Next
 
-                    Dim pdfBar(0 To 7), pdfBar2(0 To 7) As RectangleF
-                    For i As Integer = 0 To 7
-                        ' Bar height is the pixel distance from the value-0 baseline to the value.
-                        ' Width is one unit of the horizontal scale, and the left edge sits half a
-                        ' unit left of distXaxisPDF, so each of the 8 bars is centred on its
-                        ' point. dist is read 1-based, at indexes 1 to 8.
-                        Dim aHeight As Integer = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1))
-                        Dim aWidth As Integer = theta2Curve(1) - theta2Curve(0)
-                        Dim rect As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1)), aWidth, aHeight)
-                        pdfBar(i) = rect
+                ' Observed bars are filled before the simulated ones are outlined, so the red
+                ' outlines stay visible over the fill.
+                If ComboBox4.Text.ToLower = "observed" Or ComboBox4.Text = "Both" Then e.Graphics.FillRectangles(Brushes.LightBlue, pdfBar)
+                If ComboBox4.Text.ToLower = "simulated" Or ComboBox4.Text = "Both" Then e.Graphics.DrawRectangles(Pens.Red, pdfBar2)
 
-                        aHeight = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1))
-                        aWidth = theta2Curve(1) - theta2Curve(0)
-                        Dim rect2 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1)), aWidth, aHeight)
-                        pdfBar2(i) = rect2
-                    Next
-
-                    ' Observed bars are filled before the simulated ones are outlined, so the red
-                    ' outlines stay visible over the fill.
-                    If ComboBox4.Text.ToLower = "observed" Or ComboBox4.Text = "Both" Then e.Graphics.FillRectangles(Brushes.LightBlue, pdfBar)
-                    If ComboBox4.Text.ToLower = "simulated" Or ComboBox4.Text = "Both" Then e.Graphics.DrawRectangles(Pens.Red, pdfBar2)
-
-                    ' The baseline is redrawn over the bottoms of the bars.
-                    e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
-
-                End If
+                ' The baseline is redrawn over the bottoms of the bars.
+                e.Graphics.DrawLine(Pens.Black, curveLeft, resizeH(400), resizeW(600), resizeH(400))
 
                 If ComboBox4.Text.ToLower = "both" Then
                     Dim X, Y As Integer

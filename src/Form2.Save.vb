@@ -388,41 +388,39 @@ Partial Public Class Form2
                 g.DrawString("Standardized Residual", Me.Font, Brushes.Black, PictureBox1.Width / 2 - 35, resizeH(400) + 23)
 
                 '************************  standardized   *******************************************************************************
-                If True Then
-                    Dim recX, recY As Integer
-                    Dim rect1(7), rect2(7) As RectangleF
+                Dim recX, recY As Integer
+                Dim rect1(7), rect2(7) As RectangleF
 
-                    For i = 0 To 7  'draw PDF bars
-                        ' Bar height is the pixel distance from the zero line to the value, and
-                        ' the bar top sits at the value's y position.
-                        recY = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1))
-                        ' Each bar is one theta unit wide.
-                        recX = (theta2Curve(1) - theta2Curve(0))
+                For i = 0 To 7  'draw PDF bars
+                    ' Bar height is the pixel distance from the zero line to the value, and
+                    ' the bar top sits at the value's y position.
+                    recY = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1))
+                    ' Each bar is one theta unit wide.
+                    recX = (theta2Curve(1) - theta2Curve(0))
 
-                        ' The left edge is half a theta unit before distXaxisPDF, so the bar is
-                        ' centred on its x value. Single results are converted to the Integer
-                        ' fields of Rectangle.
-                        Dim rec1 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1)), recX, recY)
+                    ' The left edge is half a theta unit before distXaxisPDF, so the bar is
+                    ' centred on its x value. Single results are converted to the Integer
+                    ' fields of Rectangle.
+                    Dim rec1 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(1, 1, distType, i + 1)), recX, recY)
 
-                        rect1(i) = rec1
+                    rect1(i) = rec1
 
-                        ' Simulated bars use the same geometry from dist(2,...). They are outlined
-                        ' in red over the filled observed bars.
-                        recY = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1))
-                        recX = (theta2Curve(1) - theta2Curve(0))
+                    ' Simulated bars use the same geometry from dist(2,...). They are outlined
+                    ' in red over the filled observed bars.
+                    recY = free2Curve(maxYPDF, 0) - free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1))
+                    recX = (theta2Curve(1) - theta2Curve(0))
 
-                        Dim rec2 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1)), recX, recY)
+                    Dim rec2 As New Rectangle(theta2Curve(Form1.distXaxisPDF(i + 1) - 0.5), free2Curve(maxYPDF, Form1.dist(2, 1, distType, i + 1)), recX, recY)
 
-                        rect2(i) = rec2
-                    Next
+                    rect2(i) = rec2
+                Next
 
-                    If ComboBox4.Text.ToLower = "observed" Or ComboBox4.Text = "Both" Then
-                        g.FillRectangles(Brushes.LightBlue, rect1)
-                    End If
+                If ComboBox4.Text.ToLower = "observed" Or ComboBox4.Text = "Both" Then
+                    g.FillRectangles(Brushes.LightBlue, rect1)
+                End If
 
-                    If ComboBox4.Text.ToLower = "simulated" Or ComboBox4.Text = "Both" Then
-                        g.DrawRectangles(Pens.Red, rect2)
-                    End If
+                If ComboBox4.Text.ToLower = "simulated" Or ComboBox4.Text = "Both" Then
+                    g.DrawRectangles(Pens.Red, rect2)
                 End If
 
                 If ComboBox4.Text.ToLower = "both" Then
